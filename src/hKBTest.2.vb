@@ -4,6 +4,14 @@ Partial Public Class hKBTest
     Inherits System.Windows.Forms.Form
 
 #Region "Private Events"
+    Private Sub hKBTest_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        SetKbMap()
+        SetNormalVKey()
+        RefreshForm_SetFuncMode()
+        RefreshForm_SetKeyPressCnt()
+        RefreshForm_ShowVKeyPressCnt()
+    End Sub
+
     Private Sub MyKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
     End Sub
 
@@ -120,7 +128,7 @@ Partial Public Class hKBTest
                     ' hNorUP_FrColor. SetNormalVKey relies on this to restore colours.
                     Keyboard.hKbSet.VK_Attrib(MyIndex) = IIf(hKbPanel.Controls(i).ForeColor = Keyboard.hNorUP_FrColor, "NORMAL", "FUNCTION")
 
-                    MySclText = Keyboard.hKbSet.VK_Display(MyIndex) & " (" & GetVKFCode(Keyboard.hKbSet.Scl(MyIndex).Flag, Keyboard.hKbSet.Scl(MyIndex).Code) & ")"
+                    MySclText = Keyboard.hKbSet.VK_Display(MyIndex) & " (" & GetVKFCode(Keyboard.hKbSet.Scl(j).Flag, Keyboard.hKbSet.Scl(j).Code) & ")"
                     SetToolTip(hKbPanel.Controls(i), MySclText)
                     Exit For
                 End If

@@ -71,6 +71,16 @@ Partial Public Class hKBTest
 #Region "Declarations"
 
 #Region "Enum Declarations"
+    Private Enum Mode
+        Normal
+        Diagnostics
+    End Enum
+
+    Private Enum Switch
+        Enable
+        Disable
+    End Enum
+
     ''' <summary>
     ''' The form starts in Mode.Normal with press counting set to Switch.Disable.
     ''' </summary>
