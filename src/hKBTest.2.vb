@@ -10,15 +10,47 @@ Partial Public Class hKBTest
         RefreshForm_SetFuncMode()
         RefreshForm_SetKeyPressCnt()
         RefreshForm_ShowVKeyPressCnt()
+
+        hKbhk = New MyKbhk
+        AddHandler hKbhk.KeyDown, AddressOf MyKeyDown
+        AddHandler hKbhk.KeyPress, AddressOf MyKeyPress
+        AddHandler hKbhk.KeyUp, AddressOf MyKeyUp
+    End Sub
+
+    Private Sub hKBTest_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        hKbhk.Unhook()
     End Sub
 
     Private Sub MyKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        Dim MyIndex As Integer = GetVKIndex(), MyCnt As Integer = hCurrentVKF_Cnt
+        If MyIndex = 0 Then Exit Sub
+
+        ' CountVKFCode adds a key only once while it is held, so auto-repeat counts no new press.
+        CountVKFCode(GetVKFCode(hKbhk.Flag, hKbhk.Code), "DN")
+        If hCurrentVKF_Cnt > MyCnt Then Keyboard.hKbSet.VK_PressCnt(MyIndex) += 1
+        Keyboard.hKbSet.VK(MyIndex).BackColor = Keyboard.hNorDN_BgColor
+        Keyboard.hKbSet.VK(MyIndex).ForeColor = Keyboard.hNorDN_FrColor
+        RefreshForm_AppendKeyMsg("DN", e.KeyValue, MyIndex)
+        RefreshForm_ShowVKeyPressCnt()
+        RefreshForm_ShowVKFCnt()
     End Sub
 
     Private Sub MyKeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+        RefreshForm_AppendMsg(Now.ToString("HH:mm:ss") & " CH " & GetVKFCode(AscW(e.KeyChar)) & " " & e.KeyChar, lstMsgbox)
     End Sub
 
     Private Sub MyKeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        Dim MyIndex As Integer = GetVKIndex()
+        If MyIndex = 0 Then Exit Sub
+
+        CountVKFCode(GetVKFCode(hKbhk.Flag, hKbhk.Code), "UP")
+        ' In Diagnostics a released key keeps its down colours, so every key tested stays marked.
+        If FuncMode = Mode.Normal Then
+            Keyboard.hKbSet.VK(MyIndex).ForeColor = IIf(Keyboard.hKbSet.VK_Attrib(MyIndex) = "NORMAL", Keyboard.hNorUP_FrColor, Keyboard.hFunUP_FrColor)
+            Keyboard.hKbSet.VK(MyIndex).BackColor = IIf(Keyboard.hKbSet.VK_Attrib(MyIndex) = "NORMAL", Keyboard.hNorUP_BgColor, Keyboard.hFunUP_BgColor)
+        End If
+        RefreshForm_AppendKeyMsg("UP", e.KeyValue, MyIndex)
+        RefreshForm_ShowVKFCnt()
     End Sub
 #End Region
 
@@ -56,6 +88,17 @@ Partial Public Class hKBTest
             If .Items.Count > 240 Then .Items.RemoveAt(.Items.Count - 1)
         End With
     End Sub
+    Private Sub RefreshForm_AppendKeyMsg(ByVal hStatus As String, ByVal hKeyValue As Integer, ByVal MyIndex As Integer)
+        RefreshForm_AppendMsg(Now.ToString("HH:mm:ss") & " " & hStatus & " " & GetVKFCode(hKeyValue) & " " & GetVKFCode(hKbhk.Flag, hKbhk.Code) & " " & Keyboard.hKbSet.VK_Display(MyIndex), lstMsgbox)
+    End Sub
+
+    Private Sub RefreshForm_ShowVKFCnt()
+        lblCurrentKp.Text = hCurrentVKF_Cnt
+        lblcCurrentKp.Text = GetVKFText(hCurrentVKF, hCurrentVKF_Dt)
+        lblCurrentMax.Text = hCurrMaxVKF_Cnt & "  " & GetVKFText(hCurrMaxVKF, hCurrMaxVKF_Dt)
+        lblMaxKp.Text = hMaxVKF_Cnt & "  " & GetVKFText(hMaxVKF, hMaxVKF_Dt)
+    End Sub
+
     Private Sub RefreshForm_SetFuncMode()
         '顯示目前的Mode
         Select Case FuncMode
@@ -135,6 +178,17 @@ Partial Public Class hKBTest
             Next
         Next
     End Sub
+
+    Private Function GetVKIndex() As Integer
+        ' The key of the last key message, by its extended flag; 0 where no label shows it.
+        Return IIf(hKbhk.Flag = 0, Keyboard.hKbSet.Scm0(hKbhk.Code), Keyboard.hKbSet.Scm1(hKbhk.Code))
+    End Function
+
+    Private Function GetVKFText(ByVal hVKF As String, ByVal hDt As DateTime) As String
+        ' ConvertVKFCode throws on an empty list, so no keys show no names.
+        If String.IsNullOrEmpty(hVKF) Then Return ""
+        Return ConvertVKFCode(hVKF) & "  (" & hDt.ToString("HH:mm:ss") & ")"
+    End Function
 
     Private Function GetVKFCode(ByVal hFlag As Integer, ByVal hCode As Integer) As String
         Dim MyFlag As String, MyCode As String

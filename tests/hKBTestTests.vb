@@ -27,6 +27,14 @@ Public Class hKBTestTests
         Return CType(MyEvents(MyKey).Target, ToolTip).GetToolTip(MyControl)
     End Function
 
+    'A key message as Mono on X11 lays it out: the virtual key in wParam, the X keycode (the Linux
+    'key code + 8) in lParam bits 16-23, bit 24 set as Mono sets it for many keys; through the loop's filters.
+    Private Sub SendKey(ByVal Msg As Integer, ByVal VKey As Keys, ByVal LinuxCode As Integer)
+        Application.FilterMessage(Message.Create(IntPtr.Zero, Msg, New IntPtr(VKey), New IntPtr(((LinuxCode + 8) << 16) Or &H1000001)))
+    End Sub
+
+    Private Const WM_KEYDOWN As Integer = &H100, WM_KEYUP As Integer = &H101, WM_CHAR As Integer = &H102
+
     <Fact>
     Public Sub Load_MapsAll104Keys()
         WithForm(Sub(MyForm)
@@ -40,6 +48,69 @@ Public Class hKBTestTests
                          Assert.Equal("FUNCTION", .VK_Attrib(.Scm1(&H1C)))
                          Assert.Equal("Decimal (0:53)", GetToolTipText(Find(MyForm, "lbk_Decimal")))
                      End With
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub KeyDownCharUp_LightCountAndLog()
+        WithForm(Sub(MyForm)
+                     Dim MyKey As Control = Find(MyForm, "lbk_A"), MyIndex As Integer = Keyboard.hKbSet.Scm0(&H1E)
+                     Dim MyCnt As Integer = Keyboard.hKbSet.VK_PressCnt(MyIndex)
+                     SendKey(WM_KEYDOWN, Keys.A, 30)
+                     Assert.Equal(Keyboard.hNorDN_BgColor, MyKey.BackColor)
+                     Assert.Equal(MyCnt + 1, Keyboard.hKbSet.VK_PressCnt(MyIndex))
+                     Assert.EndsWith(" DN 065 0:1E A", CStr(CType(Find(MyForm, "lstMsgbox"), ListBox).Items(0)))
+                     Assert.Equal("1", Find(MyForm, "lblCurrentKp").Text)
+                     Assert.StartsWith("A  (", Find(MyForm, "lblcCurrentKp").Text)
+                     SendKey(WM_CHAR, AscW("a"), 30)
+                     Assert.EndsWith(" CH 097 a", CStr(CType(Find(MyForm, "lstMsgbox"), ListBox).Items(0)))
+                     SendKey(WM_KEYUP, Keys.A, 30)
+                     Assert.Equal(Keyboard.hNorUP_BgColor, MyKey.BackColor)
+                     Assert.Equal(Keyboard.hNorUP_FrColor, MyKey.ForeColor)
+                     Assert.EndsWith(" UP 065 0:1E A", CStr(CType(Find(MyForm, "lstMsgbox"), ListBox).Items(0)))
+                     Assert.Equal("0", Find(MyForm, "lblCurrentKp").Text)
+                     Assert.StartsWith("1  A  (", Find(MyForm, "lblMaxKp").Text)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ThreeKeysHeld_MaximumKeptAfterRelease()
+        WithForm(Sub(MyForm)
+                     SendKey(WM_KEYDOWN, Keys.A, 30) : SendKey(WM_KEYDOWN, Keys.S, 31) : SendKey(WM_KEYDOWN, Keys.D, 32)
+                     Assert.Equal("3", Find(MyForm, "lblCurrentKp").Text)
+                     Assert.StartsWith("A S D  (", Find(MyForm, "lblcCurrentKp").Text)
+                     SendKey(WM_KEYUP, Keys.S, 31)
+                     Assert.StartsWith("3  A S D  (", Find(MyForm, "lblCurrentMax").Text)
+                     SendKey(WM_KEYUP, Keys.A, 30) : SendKey(WM_KEYUP, Keys.D, 32)
+                     Assert.Equal("0", Find(MyForm, "lblCurrentKp").Text)
+                     Assert.Equal("", Find(MyForm, "lblcCurrentKp").Text)
+                     Assert.Equal("0  ", Find(MyForm, "lblCurrentMax").Text)
+                     Assert.StartsWith("3  A S D  (", Find(MyForm, "lblMaxKp").Text)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LeftAndRightKeys_EachLightTheirOwn()
+        WithForm(Sub(MyForm)
+                     For Each MyPair In {({"LCtrl", 29}, {"RCtrl", 97}), ({"Enter", 28}, {"NumpadEnter", 96}), ({"RCtrl", 97}, {"LCtrl", 29}), ({"NumpadEnter", 96}, {"Enter", 28})}
+                         SendKey(WM_KEYDOWN, Keys.None, MyPair.Item1(1))
+                         Assert.Equal(Keyboard.hNorDN_BgColor, Find(MyForm, "lbk_" & MyPair.Item1(0)).BackColor)
+                         Assert.Equal(Keyboard.hFunUP_BgColor, Find(MyForm, "lbk_" & MyPair.Item2(0)).BackColor)
+                         SendKey(WM_KEYUP, Keys.None, MyPair.Item1(1))
+                     Next
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AutoRepeatAndStrayKeyUp_CountNothing()
+        WithForm(Sub(MyForm)
+                     Dim MyIndex As Integer = Keyboard.hKbSet.Scm0(&H1E), MyCnt As Integer = Keyboard.hKbSet.VK_PressCnt(MyIndex)
+                     SendKey(WM_KEYDOWN, Keys.A, 30) : SendKey(WM_KEYDOWN, Keys.A, 30)
+                     Assert.Equal(MyCnt + 1, Keyboard.hKbSet.VK_PressCnt(MyIndex))
+                     Assert.Equal("1", Find(MyForm, "lblCurrentKp").Text)
+                     SendKey(WM_KEYUP, Keys.S, 31)
+                     Assert.Equal("1", Find(MyForm, "lblCurrentKp").Text)
+                     SendKey(WM_KEYUP, Keys.A, 30)
                  End Sub)
     End Sub
 
