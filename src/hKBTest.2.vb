@@ -21,6 +21,31 @@ Partial Public Class hKBTest
         hKbhk.Unhook()
     End Sub
 
+    Private Sub lblMode_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblMode.Click
+        FuncMode = IIf(FuncMode = Mode.Normal, Mode.Diagnostics, Mode.Normal)
+        SetNormalVKey()
+        RefreshForm_SetFuncMode()
+    End Sub
+
+    Private Sub lblKeyCnt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblKeyCnt.Click
+        KeyPressCntStat = IIf(KeyPressCntStat = Switch.Enable, Switch.Disable, Switch.Enable)
+        RefreshForm_SetKeyPressCnt()
+        RefreshForm_ShowVKeyPressCnt()
+    End Sub
+
+    Private Sub lblClearKeyCnt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblClearKeyCnt.Click
+        ClearVKeyPressCnt()
+        RefreshForm_ShowVKeyPressCnt()
+    End Sub
+
+    Private Sub lblClearLog_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblClearLog.Click
+        lstMsgbox.Items.Clear()
+    End Sub
+
+    Private Sub lblClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblClose.Click
+        Me.Close()
+    End Sub
+
     Private Sub MyKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         Dim MyIndex As Integer = GetVKIndex(), MyCnt As Integer = hCurrentVKF_Cnt
         If MyIndex = 0 Then Exit Sub

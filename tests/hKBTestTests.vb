@@ -35,6 +35,11 @@ Public Class hKBTestTests
 
     Private Const WM_KEYDOWN As Integer = &H100, WM_KEYUP As Integer = &H101, WM_CHAR As Integer = &H102
 
+    'A click raised on the form's own label.
+    Private Sub Click(ByVal MyForm As Form, ByVal Name As String)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Find(MyForm, Name), {EventArgs.Empty})
+    End Sub
+
     <Fact>
     Public Sub Load_MapsAll104Keys()
         WithForm(Sub(MyForm)
@@ -111,6 +116,43 @@ Public Class hKBTestTests
                      SendKey(WM_KEYUP, Keys.S, 31)
                      Assert.Equal("1", Find(MyForm, "lblCurrentKp").Text)
                      SendKey(WM_KEYUP, Keys.A, 30)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ModeClick_DiagnosticsKeepsKeysMarked()
+        WithForm(Sub(MyForm)
+                     Click(MyForm, "lblMode")
+                     Assert.Equal(Keyboard.hNorDN_BgColor, Find(MyForm, "lblMode").BackColor)
+                     SendKey(WM_KEYDOWN, Keys.A, 30) : SendKey(WM_KEYUP, Keys.A, 30)
+                     Assert.Equal(Keyboard.hNorDN_BgColor, Find(MyForm, "lbk_A").BackColor)
+                     Click(MyForm, "lblMode")
+                     Assert.Equal(Color.Green, Find(MyForm, "lblMode").BackColor)
+                     Assert.Equal(Keyboard.hNorUP_BgColor, Find(MyForm, "lbk_A").BackColor)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub KeyCntClicks_ShowAndClearCounts()
+        WithForm(Sub(MyForm)
+                     Click(MyForm, "lblKeyCnt")
+                     SendKey(WM_KEYDOWN, Keys.A, 30) : SendKey(WM_KEYUP, Keys.A, 30)
+                     Assert.Equal("A" & vbCrLf & Keyboard.hKbSet.VK_PressCnt(Keyboard.hKbSet.Scm0(&H1E)), Find(MyForm, "lbk_A").Text)
+                     Click(MyForm, "lblClearKeyCnt")
+                     Assert.Equal("A" & vbCrLf & "0", Find(MyForm, "lbk_A").Text)
+                     Click(MyForm, "lblKeyCnt")
+                     Assert.Equal("A", Find(MyForm, "lbk_A").Text)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ClearLogAndCloseClicks()
+        WithForm(Sub(MyForm)
+                     SendKey(WM_KEYDOWN, Keys.A, 30) : SendKey(WM_KEYUP, Keys.A, 30)
+                     Click(MyForm, "lblClearLog")
+                     Assert.Empty(CType(Find(MyForm, "lstMsgbox"), ListBox).Items)
+                     Click(MyForm, "lblClose")
+                     Assert.True(MyForm.IsDisposed)
                  End Sub)
     End Sub
 
