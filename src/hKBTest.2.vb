@@ -70,10 +70,7 @@ Partial Public Class hKBTest
 
         CountVKFCode(GetVKFCode(hKbhk.Flag, hKbhk.Code), "UP")
         ' In Diagnostics a released key keeps its down colours, so every key tested stays marked.
-        If FuncMode = Mode.Normal Then
-            Keyboard.hKbSet.VK(MyIndex).ForeColor = IIf(Keyboard.hKbSet.VK_Attrib(MyIndex) = "NORMAL", Keyboard.hNorUP_FrColor, Keyboard.hFunUP_FrColor)
-            Keyboard.hKbSet.VK(MyIndex).BackColor = IIf(Keyboard.hKbSet.VK_Attrib(MyIndex) = "NORMAL", Keyboard.hNorUP_BgColor, Keyboard.hFunUP_BgColor)
-        End If
+        If FuncMode = Mode.Normal Then SetNormalVKey(MyIndex)
         RefreshForm_AppendKeyMsg("UP", e.KeyValue, MyIndex)
         RefreshForm_ShowVKFCnt()
     End Sub
@@ -173,9 +170,13 @@ Partial Public Class hKBTest
         Dim i As Integer
 
         For i = 1 To Keyboard.hKbSet.VKCnt
-            Keyboard.hKbSet.VK(i).ForeColor = IIf(Keyboard.hKbSet.VK_Attrib(i) = "NORMAL", Keyboard.hNorUP_FrColor, Keyboard.hFunUP_FrColor)
-            Keyboard.hKbSet.VK(i).BackColor = IIf(Keyboard.hKbSet.VK_Attrib(i) = "NORMAL", Keyboard.hNorUP_BgColor, Keyboard.hFunUP_BgColor)
+            SetNormalVKey(i)
         Next
+    End Sub
+
+    Private Sub SetNormalVKey(ByVal i As Integer)
+        Keyboard.hKbSet.VK(i).ForeColor = IIf(Keyboard.hKbSet.VK_Attrib(i) = "NORMAL", Keyboard.hNorUP_FrColor, Keyboard.hFunUP_FrColor)
+        Keyboard.hKbSet.VK(i).BackColor = IIf(Keyboard.hKbSet.VK_Attrib(i) = "NORMAL", Keyboard.hNorUP_BgColor, Keyboard.hFunUP_BgColor)
     End Sub
 
     Private Sub SetKbMap()
