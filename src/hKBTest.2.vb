@@ -48,14 +48,15 @@ Partial Public Class hKBTest
 
     Private Sub MyKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         Dim MyIndex As Integer = GetVKIndex(), MyCnt As Integer = hCurrentVKF_Cnt
+        Dim MyVKF As String = GetVKFCode(hKbhk.Flag, hKbhk.Code)
         If MyIndex = 0 Then Exit Sub
 
         ' CountVKFCode adds a key only once while it is held, so auto-repeat counts no new press.
-        CountVKFCode(GetVKFCode(hKbhk.Flag, hKbhk.Code), "DN")
+        CountVKFCode(MyVKF, "DN")
         If hCurrentVKF_Cnt > MyCnt Then Keyboard.hKbSet.VK_PressCnt(MyIndex) += 1
         Keyboard.hKbSet.VK(MyIndex).BackColor = Keyboard.hNorDN_BgColor
         Keyboard.hKbSet.VK(MyIndex).ForeColor = Keyboard.hNorDN_FrColor
-        RefreshForm_AppendKeyMsg("DN", e.KeyValue, MyIndex)
+        RefreshForm_AppendKeyMsg("DN", e.KeyValue, MyVKF, MyIndex)
         RefreshForm_ShowVKeyPressCnt()
         RefreshForm_ShowVKFCnt()
     End Sub
@@ -65,13 +66,13 @@ Partial Public Class hKBTest
     End Sub
 
     Private Sub MyKeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        Dim MyIndex As Integer = GetVKIndex()
+        Dim MyIndex As Integer = GetVKIndex(), MyVKF As String = GetVKFCode(hKbhk.Flag, hKbhk.Code)
         If MyIndex = 0 Then Exit Sub
 
-        CountVKFCode(GetVKFCode(hKbhk.Flag, hKbhk.Code), "UP")
+        CountVKFCode(MyVKF, "UP")
         ' In Diagnostics a released key keeps its down colours, so every key tested stays marked.
         If FuncMode = Mode.Normal Then SetNormalVKey(MyIndex)
-        RefreshForm_AppendKeyMsg("UP", e.KeyValue, MyIndex)
+        RefreshForm_AppendKeyMsg("UP", e.KeyValue, MyVKF, MyIndex)
         RefreshForm_ShowVKFCnt()
     End Sub
 #End Region
@@ -110,8 +111,8 @@ Partial Public Class hKBTest
             If .Items.Count > 240 Then .Items.RemoveAt(.Items.Count - 1)
         End With
     End Sub
-    Private Sub RefreshForm_AppendKeyMsg(ByVal hStatus As String, ByVal hKeyValue As Integer, ByVal MyIndex As Integer)
-        RefreshForm_AppendMsg(Now.ToString("HH:mm:ss") & " " & hStatus & " " & GetVKFCode(hKeyValue) & " " & GetVKFCode(hKbhk.Flag, hKbhk.Code) & " " & Keyboard.hKbSet.VK_Display(MyIndex), lstMsgbox)
+    Private Sub RefreshForm_AppendKeyMsg(ByVal hStatus As String, ByVal hKeyValue As Integer, ByVal hVKFCode As String, ByVal MyIndex As Integer)
+        RefreshForm_AppendMsg(Now.ToString("HH:mm:ss") & " " & hStatus & " " & GetVKFCode(hKeyValue) & " " & hVKFCode & " " & Keyboard.hKbSet.VK_Display(MyIndex), lstMsgbox)
     End Sub
 
     Private Sub RefreshForm_ShowVKFCnt()
