@@ -97,8 +97,8 @@ Partial Public Class hKBTest
     End Sub
 
     Private Sub SetToolTip(ByRef Control As Control, ByVal Caption As String)
-        ' Each call creates a new ToolTip object rather than reusing one.
-        Dim ToolTip As New System.Windows.Forms.ToolTip
+        ' One ToolTip, held in components, serves every key and is disposed with the form.
+        Static ToolTip As New System.Windows.Forms.ToolTip(components)
 
         ToolTip.SetToolTip(Control, Caption)
     End Sub

@@ -84,6 +84,7 @@ Partial Class hKBTest
     'the counters and the log.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
         Me.hKbPanel = New System.Windows.Forms.Panel
         Me.pnlFunction = New System.Windows.Forms.Panel
         Me.lstMsgbox = New System.Windows.Forms.ListBox
