@@ -210,7 +210,7 @@ Partial Class hKBTest
         Me.lblClose = NewLabel(pnlFunction, "lblClose", "关闭", 793, 3, 110, 26)
         Me.lblCurrentKp = NewLabel(pnlFunction, "lblCurrentKp", "0", 3, 34, 56, 56)
         Me.lblCurrentKp.Font = New System.Drawing.Font(Me.Font.FontFamily, 24)
-        Me.lblcCurrentKp = NewLabel(pnlFunction, "lblcCurrentKp", "", 64, 34, 839, 18, ContentAlignment.MiddleLeft)
+        Me.lblCurrentKeys = NewLabel(pnlFunction, "lblCurrentKeys", "", 64, 34, 839, 18, ContentAlignment.MiddleLeft)
         Me.Label2 = NewLabel(pnlFunction, "Label2", "本轮最多:", 64, 53, 80, 18, ContentAlignment.MiddleLeft)
         Me.lblCurrentMax = NewLabel(pnlFunction, "lblCurrentMax", "0", 144, 53, 759, 18, ContentAlignment.MiddleLeft)
         Me.Label3 = NewLabel(pnlFunction, "Label3", "历史最多:", 64, 72, 80, 18, ContentAlignment.MiddleLeft)

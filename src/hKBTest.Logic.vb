@@ -117,7 +117,7 @@ Partial Public Class hKBTest
 
     Private Sub RefreshForm_ShowVKFCnt()
         lblCurrentKp.Text = hCurrentVKF_Cnt
-        lblcCurrentKp.Text = GetVKFText(hCurrentVKF, hCurrentVKF_Dt)
+        lblCurrentKeys.Text = GetVKFText(hCurrentVKF, hCurrentVKF_Dt)
         lblCurrentMax.Text = hCurrMaxVKF_Cnt & "  " & GetVKFText(hCurrMaxVKF, hCurrMaxVKF_Dt)
         lblMaxKp.Text = hMaxVKF_Cnt & "  " & GetVKFText(hMaxVKF, hMaxVKF_Dt)
     End Sub

@@ -43,11 +43,7 @@ Partial Public Class hKBTest
     Friend WithEvents lblCurrentKp As System.Windows.Forms.Label
     Friend WithEvents lblCurrentMax As System.Windows.Forms.Label
     Friend WithEvents lblMaxKp As System.Windows.Forms.Label
-    ''' <summary>
-    ''' lblcCurrentKp and lblCurrentKp are separate labels whose names differ by one letter, so
-    ''' check which one an edit targets.
-    ''' </summary>
-    Friend WithEvents lblcCurrentKp As System.Windows.Forms.Label
+    Friend WithEvents lblCurrentKeys As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents lblClearKeyCnt As System.Windows.Forms.Label
