@@ -5,7 +5,7 @@ Imports IL.Library
 
 Public Class hKBTestTests
 
-    'The program's form, created and shown as the start shows it, and closed after the test.
+    'The program's form, created and shown as the program starts it, and closed after the test.
     Private Sub WithForm(ByVal Test As Action(Of hKBTest))
         Dim MyForm As New hKBTest
         MyForm.Show()

@@ -1,6 +1,6 @@
 Namespace My
 
-    'The start: Visual Basic's application framework makes hKBTest the main form.
+    'Visual Basic's application framework makes hKBTest the main form.
     Partial Friend Class MyApplication
 
         Protected Overrides Sub OnCreateMainForm()
